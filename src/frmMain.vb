@@ -80,6 +80,21 @@ Public Class frmMain
                 End Try
                 e.Result = ls
                 Exit Select
+            Case 2 ' save connect string
+                Dim msg As String = ""
+                BackgroundWorker1.ReportProgress(-4)
+                Try
+                    ' Only ConnectString changes; the rest of cnn.dat is written back as it was.
+                    Dim DS As New DataSet
+                    DS.ReadXml(Application.StartupPath & "\cnn.dat")
+                    DS.Tables(0).Rows(0).Item("ConnectString") = bConnectString.Text
+                    DS.WriteXml(Application.StartupPath & "\cnn.dat", XmlWriteMode.WriteSchema)
+                Catch ex As Exception
+                    msg = ex.Message
+                End Try
+                ls.Add(msg)
+                e.Result = ls
+                Exit Select
             Case 3 ' check connect
                 Dim msg As String = ""
                 BackgroundWorker1.ReportProgress(-2)
