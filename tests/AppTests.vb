@@ -10,7 +10,7 @@ Public Class AppTests
         Dim main As frmMain = app.GetType.GetProperty("MainForm", flags).GetValue(app)
         main.Show()
         Application.DoEvents()
-        Assert.Equal("SQLAutoScripting - Ver " & GetType(frmMain).Assembly.GetName.Version.ToString, main.Text)
+        Assert.Equal(Application.ProductName & " - Ver " & GetType(frmMain).Assembly.GetName.Version.ToString, main.Text)
         Assert.Equal("Server=127.0.0.1,1;Database=Shop;uid=sa;pwd=x", main.bConnectString.Text)
         Assert.Equal("Demo", main.txtRootNameSpace.Text)
         main.Close()
@@ -38,12 +38,13 @@ Public Class AppTests
     Sub RegisterSavesNameAndCode()
         File.Delete(StartupFile("keys.dat"))
         Dim main = ShowMain()
-        OnDialog(Of Register)(Sub(reg)
+        Dim check = OnDialog(Of Register)(Sub(reg)
                                   reg.txtFullName.Text = "Ann Lee"
                                   reg.txtActiveCode.Text = "0123456789abcdef0123456789abcdef"
                                   reg.btnOK.PerformClick()
                               End Sub)
         main.mnuRegister.PerformClick()
+        check()
         Dim ds As New DataSet
         ds.ReadXml(StartupFile("keys.dat"))
         Assert.Equal("Ann Lee", ds.Tables(0).Rows(0)("FullName"))

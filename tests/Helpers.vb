@@ -11,17 +11,31 @@ Module Helpers
         End While
     End Sub
 
-    ''' <summary>Runs Action on the modal dialog of type T as soon as it is shown.</summary>
-    Sub OnDialog(Of T As Form)(ByVal Action As Action(Of T))
+    ''' <summary>
+    ''' Runs Action on the modal dialog of type T as soon as it is shown, then closes the dialog if the
+    ''' action left it open. Returns a check that rethrows what the action threw.
+    ''' </summary>
+    Function OnDialog(Of T As Form)(ByVal Action As Action(Of T)) As Action
+        Dim failure As Exception = Nothing, ran As Boolean = False
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
                                  Dim dlg = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
                                  If dlg Is Nothing Then Return
                                  tmr.Stop()
-                                 Action(dlg)
+                                 Try
+                                     Action(dlg)
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                                 ran = True
+                                 If dlg.Visible Then dlg.Close()
                              End Sub
         tmr.Start()
-    End Sub
+        Return Sub()
+                   If failure IsNot Nothing Then Throw New Exception("The dialog's part failed.", failure)
+                   Assert.True(ran, "The dialog did not open.")
+               End Sub
+    End Function
 
     Function StartupFile(ByVal Name As String) As String
         Return Path.Combine(Application.StartupPath, Name)
@@ -45,3 +59,54 @@ Module Helpers
         Return main
     End Function
 End Module
+
+''' <summary>The SQL Server stand-in, started once for the run on a free port with example.sql.</summary>
+Module StandIn
+    Public Const Password As String = "secret"
+    Private Server As Process
+    Private ServerPort As Integer
+
+    Function Port() As Integer
+        If Server Is Nothing Then
+            Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            probe.Start()
+            ServerPort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+            probe.Stop()
+            Dim info As New ProcessStartInfo("mono", String.Format("SqlServerStandIn.exe --port {0} --password {1} example.sql", ServerPort, Password))
+            info.WorkingDirectory = Application.StartupPath
+            info.UseShellExecute = False
+            info.RedirectStandardOutput = True
+            Server = Process.Start(info)
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Server.Kill()
+            Assert.StartsWith("Listening", Server.StandardOutput.ReadLine())
+        End If
+        Return ServerPort
+    End Function
+
+    Function ConnectString(Optional ByVal Pwd As String = Password) As String
+        Return String.Format("Server=127.0.0.1,{0};Database=Shop;uid=sa;pwd={1}", Port(), Pwd)
+    End Function
+
+    ''' <summary>Points cnn.dat at the stand-in's Shop database.</summary>
+    Sub UseShop(Optional ByVal Folder As String = "")
+        WriteCnn(ConnectString(), Folder)
+    End Sub
+End Module
+
+''' <summary>Answers the next message box with Answer and keeps its text.</summary>
+Class MessageBoxAnswer
+    Public Text As String
+
+    Sub New(ByVal Answer As DialogResult)
+        Dim formType As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType Is formType AndAlso f.Visible)
+                                 If box Is Nothing Then Return
+                                 tmr.Stop()
+                                 Text = formType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+                                 box.DialogResult = Answer
+                             End Sub
+        tmr.Start()
+    End Sub
+End Class
