@@ -1,0 +1,76 @@
+Public Class GenerateTests
+    ''' <summary>Lists the tables, picks one and presses Excute!, waiting for the job to end.</summary>
+    Friend Shared Sub Generate(ByVal Main As frmMain, ByVal Table As String, Optional ByVal BeforeExcute As Action = Nothing)
+        Main.bExecute.PerformClick()
+        WaitFor(Function() Not Main.BackgroundWorker1.IsBusy AndAlso Main.lblTotal.Text <> "")
+        Main.lstTable.SelectedValue = Table
+        If BeforeExcute IsNot Nothing Then BeforeExcute()
+        Main.btnExcute.PerformClick()
+        WaitFor(Function() Not Main.BackgroundWorker1.IsBusy)
+    End Sub
+
+    <Fact>
+    Sub ExcuteWritesScriptsPerOptionAndClasses()
+        UseShop()
+        Dim main = ShowMain()
+        main.chkSelectAll.Checked = True
+        Generate(main, "tblCustomer")
+        Assert.Contains("CREATE procedure dbo.[procCustomer_add]", main.txtResult.Text)
+        Assert.Contains("CREATE procedure dbo.[procCustomer_update]", main.txtResult.Text)
+        Assert.Contains("CREATE procedure dbo.[procCustomer_delete]", main.txtResult.Text)
+        Assert.Contains("CREATE procedure dbo.[procCustomer_getall]", main.txtResult.Text)
+        Assert.DoesNotContain("[procCustomer_get]", main.txtResult.Text)
+        Assert.Contains("select SCOPE_IDENTITY()", main.txtResult.Text)
+        Assert.Contains("(@CustomerID=dbo.[tblCustomer].CustomerID)", main.txtResult.Text)
+        Assert.Contains("namespace Demo", main.txtBLL.Text)
+        Assert.Contains("procCustomer_add", main.txtDAL.Text)
+        Assert.NotEqual("", main.txtFacade.Text)
+        Assert.True(main.btnRun.Enabled)
+
+        main.chkEmbedded.Checked = True
+        Generate(main, "tblCustomer")
+        Assert.Equal("", main.txtResult.Text)
+        Assert.Contains("insert into dbo.[tblCustomer]", main.txtDAL.Text)
+        main.Close()
+    End Sub
+
+    <Fact>
+    Sub ExcuteOnVanishedTableSaysNotFound()
+        UseShop()
+        Assert.Equal("", SqlDataProvider.ExecuteNoneScript("CREATE TABLE tblGone (ID int NOT NULL)"))
+        Dim main = ShowMain()
+        Generate(main, "tblGone", Sub() SqlDataProvider.ExecuteNoneScript("DROP TABLE tblGone"))
+        Assert.Equal("Data Table name ""tblGone"" not found in specific database!", main.staStatus.Text)
+        main.Close()
+    End Sub
+
+    <Fact>
+    Sub SaveTsqlAndSaveCodeWriteFilesNamedFromTable()
+        Dim folder As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(folder)
+        UseShop(folder)
+        Dim main = ShowMain()
+        Generate(main, "tblCustomer")
+        Dim box As New MessageBoxAnswer(DialogResult.OK)
+        main.btnSaveTSQL.PerformClick()
+        Assert.Equal({"proccustomer_add.sql", "proccustomer_delete.sql", "proccustomer_update.sql"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Contains("CREATE procedure dbo.[procCustomer_add]", File.ReadAllText(Path.Combine(folder, "proccustomer_add.sql")))
+        Assert.StartsWith("Save 3 TSQL file(s) successful!", box.Text)
+
+        main.TabMain.SelectedTab = main.TabPage2
+        box = New MessageBoxAnswer(DialogResult.OK)
+        main.btnSavetoFile.PerformClick()
+        Assert.Equal(main.txtBLL.Text, File.ReadAllText(Path.Combine(folder, "BLL", "TblCustomer.cs")))
+        Assert.Equal(main.txtDAL.Text, File.ReadAllText(Path.Combine(folder, "DAL", "TblCustomer.cs")))
+        Assert.False(Directory.Exists(Path.Combine(folder, "Facade")))
+        Assert.StartsWith("Save 2 code file(s) successful!", box.Text)
+
+        main.txtFileLocation.Text = Path.Combine(folder, "withFacade")
+        Directory.CreateDirectory(main.txtFileLocation.Text)
+        main.chkFacade.Checked = False
+        box = New MessageBoxAnswer(DialogResult.OK)
+        main.btnSavetoFile.PerformClick()
+        Assert.Equal(main.txtFacade.Text, File.ReadAllText(Path.Combine(folder, "withFacade", "Facade", "TblCustomer.cs")))
+        main.Close()
+    End Sub
+End Class
