@@ -66,17 +66,19 @@ Public NotInheritable Class SqlHelper
     End Function
 
     ''' <summary>
-    ''' The values are sent without names, so the server binds them to the procedure's parameters
-    ''' in the order given.
+    ''' Asks the server for the procedure's parameters, as the Application Block does, and gives them the
+    ''' values in the order given.
     ''' </summary>
     Private Shared Function ProcedureCommand(ByVal Connection As SqlConnection, ByVal SpName As String, ByVal ParameterValues() As Object) As SqlCommand
         Dim cmd As New SqlCommand(SpName, Connection)
         cmd.CommandType = CommandType.StoredProcedure
-        If ParameterValues IsNot Nothing Then
-            For Each value As Object In ParameterValues
-                cmd.Parameters.Add(New SqlParameter With {.Value = If(value, DBNull.Value)})
-            Next
-        End If
+        SqlCommandBuilder.DeriveParameters(cmd)
+        cmd.Parameters.RemoveAt(0) ' the return value
+        If ParameterValues Is Nothing Then ParameterValues = New Object() {}
+        If cmd.Parameters.Count <> ParameterValues.Length Then Throw New ArgumentException("Parameter count does not match Parameter Value count.")
+        For i As Integer = 0 To ParameterValues.Length - 1
+            cmd.Parameters(i).Value = If(ParameterValues(i), DBNull.Value)
+        Next
         Return cmd
     End Function
 End Class

@@ -50,6 +50,7 @@ Public Class SqlEngine
         "COLUMN_DEFAULT text, IS_NULLABLE text, DATA_TYPE text, CHARACTER_MAXIMUM_LENGTH integer, NUMERIC_PRECISION integer, NUMERIC_SCALE integer, is_identity integer);" &
         "CREATE TABLE __constraints (CONSTRAINT_CATALOG text, CONSTRAINT_SCHEMA text, CONSTRAINT_NAME text, TABLE_CATALOG text, TABLE_SCHEMA text, TABLE_NAME text, COLUMN_NAME text, ORDINAL_POSITION integer);" &
         "CREATE TABLE __procedures (name text PRIMARY KEY COLLATE NOCASE, parameters text, body text);" &
+        "CREATE TABLE __parameters (procedure_name text COLLATE NOCASE, ordinal integer, name text, type_name text, max_length integer, precision integer, scale integer, is_output integer);" &
         "CREATE TABLE __identity (table_name text PRIMARY KEY COLLATE NOCASE, column_name text, last_value integer, step integer);" &
         "CREATE VIEW information_schema_columns AS SELECT TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, " &
         "DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM __columns;" &

@@ -297,7 +297,9 @@ Public Class SqlSession
         If IsTable AndAlso Query("SELECT 1 FROM __columns WHERE TABLE_NAME = @n", p).Rows.Count > 0 Then
             Run(String.Format("DROP TABLE [{0}]", Name))
             Run("DELETE FROM __columns WHERE TABLE_NAME = @n; DELETE FROM __constraints WHERE TABLE_NAME = @n; DELETE FROM __identity WHERE table_name = @n", p)
-        ElseIf IsTable OrElse Query("DELETE FROM __procedures WHERE name = @n", p).RowCount = 0 Then
+        ElseIf Not IsTable AndAlso Query("DELETE FROM __procedures WHERE name = @n", p).RowCount > 0 Then
+            Run("DELETE FROM __parameters WHERE procedure_name = @n", p)
+        Else
             Throw New TSqlException(3701, String.Format("Cannot drop the {0} '{1}', because it does not exist or you do not have permission.", If(IsTable, "table", "procedure"), Name))
         End If
     End Sub
@@ -308,12 +310,22 @@ Public Class SqlSession
         If Not m.Success Then Throw New TSqlException(102, "Incorrect syntax near the procedure's parameters.")
         Dim name As String = SqlEngine.BareName(m.Groups(1).Value)
         If ObjectExists(name) Then Throw New TSqlException(2714, String.Format("There is already an object named '{0}' in the database.", name))
-        Dim parameters As String = String.Join(",", Regex.Matches(m.Groups(2).Value, "@(\w+)").Cast(Of Match).Select(Function(x) x.Groups(1).Value))
-        Run("INSERT INTO __procedures VALUES (@n, @p, @b)", New Dictionary(Of String, Object) From {{"n", name}, {"p", parameters}, {"b", m.Groups(3).Value}})
+        Dim parameters = Regex.Matches(m.Groups(2).Value, "@(\w+)\s+(?:as\s+)?(\w+)(?:\s*\(\s*(\w+)\s*(?:,\s*(\d+)\s*)?\))?(?:\s*=\s*(?:N?'(?:[^']|'')*'|[-\w.]+))?(\s+(?:output|out)\b)?", Opts).Cast(Of Match).ToList
+        Run("INSERT INTO __procedures VALUES (@n, @p, @b)", New Dictionary(Of String, Object) From {{"n", name}, {"p", String.Join(",", parameters.Select(Function(x) x.Groups(1).Value))}, {"b", m.Groups(3).Value}})
+        For i As Integer = 0 To parameters.Count - 1
+            Dim g As GroupCollection = parameters(i).Groups
+            Dim size As Object = If(g(3).Value = "", CObj(DBNull.Value), If(g(3).Value.ToLower = "max", -1, Val(g(3).Value)))
+            Run("INSERT INTO __parameters VALUES (@n, @o, @p, @t, @len, @prec, @scale, @out)", New Dictionary(Of String, Object) From {
+                {"n", name}, {"o", i + 1}, {"p", "@" & g(1).Value}, {"t", g(2).Value.ToLower}, {"len", size}, {"prec", size}, {"scale", If(g(4).Value = "", 0, Val(g(4).Value))}, {"out", If(g(5).Success, 1, 0)}})
+        Next
     End Sub
 
     ''' <summary>Runs a procedure with its values bound by name, or by position where a value has no name.</summary>
     Public Sub ExecuteProcedure(ByVal Name As String, ByVal Values As List(Of KeyValuePair(Of String, Object)), ByVal Results As List(Of StatementResult))
+        If Regex.IsMatch(SqlEngine.BareName(Name), "^sp_procedure_params(_100)?_managed$", Opts) Then
+            Results.Add(ProcedureParameters(CStr(Values(0).Value)))
+            Return
+        End If
         Dim proc As StatementResult = Query("SELECT parameters, body FROM __procedures WHERE name = @n", New Dictionary(Of String, Object) From {{"n", SqlEngine.BareName(Name)}})
         If proc.Rows.Count = 0 Then Throw New TSqlException(2812, String.Format("Could not find stored procedure '{0}'.", Name))
         Dim names() As String = CStr(proc.Rows(0)(0)).Split({","c}, StringSplitOptions.RemoveEmptyEntries)
@@ -327,6 +339,33 @@ Public Class SqlSession
         Next
         ExecuteBatch(CStr(proc.Rows(0)(1)), params, Results)
     End Sub
+
+    ''' <summary>
+    ''' What sp_procedure_params_100_managed gives, as SqlCommandBuilder.DeriveParameters reads it: the
+    ''' return value, then each parameter with its SqlDbType, direction, length, precision and scale.
+    ''' </summary>
+    Private Function ProcedureParameters(ByVal Procedure As String) As StatementResult
+        Dim sqlDbTypes() As String = {"bigint", "binary", "bit", "char", "datetime", "decimal", "float", "image", "int", "money", "nchar", "ntext", "nvarchar", "real",
+            "uniqueidentifier", "smalldatetime", "smallint", "smallmoney", "text", "timestamp", "tinyint", "varbinary", "varchar"}
+        Dim result As New StatementResult
+        result.Columns.AddRange({"PARAMETER_NAME", "ORDINAL_POSITION", "PARAMETER_TYPE", "MANAGED_DATA_TYPE", "CHARACTER_MAXIMUM_LENGTH", "NUMERIC_PRECISION", "NUMERIC_SCALE", "TYPE_NAME", "SS_DATETIME_PRECISION"})
+        result.Types.AddRange({GetType(String), GetType(Integer), GetType(Short), GetType(Short), GetType(Integer), GetType(Short), GetType(Short), GetType(String), GetType(Short)})
+        Dim parameters As StatementResult = Query("SELECT name, ordinal, is_output, type_name, max_length, precision, scale FROM __parameters WHERE procedure_name = @n ORDER BY ordinal", New Dictionary(Of String, Object) From {{"n", SqlEngine.BareName(Procedure)}})
+        If parameters.Rows.Count > 0 OrElse Query("SELECT 1 FROM __procedures WHERE name = @n", New Dictionary(Of String, Object) From {{"n", SqlEngine.BareName(Procedure)}}).Rows.Count > 0 Then
+            result.Rows.Add({"@RETURN_VALUE", 0, 4S, 8S, DBNull.Value, 10S, 0S, "int", DBNull.Value})
+        End If
+        For Each p() As Object In parameters.Rows
+            Dim typeName As String = If(CStr(p(3)) = "numeric", "decimal", CStr(p(3)))
+            Dim isDecimal As Boolean = typeName = "decimal"
+            Dim isText As Boolean = {"binary", "char", "nchar", "nvarchar", "varbinary", "varchar"}.Contains(typeName)
+            Dim typeIndex As Integer = Array.IndexOf(sqlDbTypes, typeName)
+            If typeIndex < 0 Then typeIndex = 12 ' nvarchar
+            result.Rows.Add({p(0), p(1), If(CLng(p(2)) = 1, 2S, 1S), CShort(typeIndex), If(isText, If(IsDBNull(p(4)), 1, p(4)), DBNull.Value),
+                If(isDecimal, If(IsDBNull(p(5)), 18S, CShort(p(5))), DBNull.Value), If(isDecimal, CShort(p(6)), DBNull.Value), typeName, DBNull.Value})
+        Next
+        result.RowCount = result.Rows.Count
+        Return result
+    End Function
 
     Private Shared Function SplitTopLevel(ByVal Text As String) As List(Of String)
         Dim parts As New List(Of String)
