@@ -51,4 +51,21 @@ Public Class AppTests
         Assert.Equal("0123456789abcdef0123456789abcdef", ds.Tables(0).Rows(0)("ActiveCode"))
         main.Close()
     End Sub
+
+    <Fact>
+    Sub ExitClosesUnlessAJobRuns()
+        Dim silent As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        silent.Start()
+        WriteCnn("Server=127.0.0.1," & CType(silent.LocalEndpoint, Net.IPEndPoint).Port & ";Database=Shop;uid=sa;pwd=x;Connect Timeout=3")
+        Dim main = ShowMain()
+        main.bConnect.PerformClick()
+        Dim box As New MessageBoxAnswer(DialogResult.OK)
+        main.Close()
+        Assert.Equal("Programm being process, please wait...", box.Text)
+        Assert.False(main.IsDisposed)
+        WaitFor(Function() Not main.BackgroundWorker1.IsBusy)
+        main.ExitToolStripMenuItem.PerformClick()
+        Assert.True(main.IsDisposed)
+        silent.Stop()
+    End Sub
 End Class
