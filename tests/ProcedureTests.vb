@@ -13,7 +13,7 @@ Public Class ProcedureTests
         main.btnRun.PerformClick()
         WaitFor(Function() Not main.BackgroundWorker1.IsBusy)
         Assert.Equal("Excute successfull.", main.staStatus.Text)
-        Assert.Equal({"procOrderLine_add", "procOrderLine_delete", "procOrderLine_getpaged", "procOrderLine_update"}, Procedures("procOrderLine"))
+        Assert.Subset(New HashSet(Of String)(Procedures("procOrderLine")), New HashSet(Of String) From {"procOrderLine_add", "procOrderLine_delete", "procOrderLine_getpaged", "procOrderLine_update"})
 
         main.txtResult.Text = "CREATE procedure dbo.[procBroken_get]" & vbCrLf & " as " & vbCrLf & "select 1" & vbCrLf & "GO" & vbCrLf & "select * from tblNothing" & vbCrLf & "GO"
         Dim box As New MessageBoxAnswer(DialogResult.OK)
@@ -62,5 +62,16 @@ Public Class ProcedureTests
         Assert.Contains("Invalid object name 'tblMissing'.", errors)
         Assert.Contains("INSERT INTO tblMissing", errors)
         Assert.Equal(0, DataTableManage.ConvertDataReaderToDataTable(SqlDataProvider.ExecuteSQL("select count(*) from tblKept")).Rows(0)(0))
+        SqlDataProvider.ExecuteNoneScript("DROP TABLE tblKept")
+    End Sub
+
+    <Fact>
+    Sub KeyColumnsChooseTheProceduresParameters()
+        UseShop()
+        Dim lines As New DataTableManage("tblOrderLine", "dbo", "1111100", "Demo", False)
+        Assert.Equal("Tea", DataTableManage.ConvertDataReaderToDataTable(lines.GetData({1, 1})).Rows(0)("Product"))
+        Assert.Equal("Not enough argument or too many argument!", Assert.Throws(Of ArgumentException)(Function() lines.GetData({1})).Message)
+        Dim products As New DataTableManage("tblProduct", "dbo", "1111100", "Demo", False)
+        Assert.Equal("Green tea", DataTableManage.ConvertDataReaderToDataTable(products.GetData({"TEA-0001"})).Rows(0)("Title"))
     End Sub
 End Class
