@@ -164,7 +164,7 @@ Partial Class Conn
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(104, 15)
         Me.Label7.TabIndex = 1
-        Me.Label7.Text = "Connect Timeout:"
+        Me.Label7.Text = "Connection Lifetime:"
         '
         'Label6
         '
@@ -173,7 +173,7 @@ Partial Class Conn
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(120, 15)
         Me.Label6.TabIndex = 1
-        Me.Label6.Text = "Connection Lifetime:"
+        Me.Label6.Text = "Connect Timeout:"
         '
         'Label5
         '
