@@ -235,9 +235,9 @@ Public Class Conn
                         Call Get_Bind_Available_Server(CType(tblResult(1), DataTable))
                     Case LVTask.Load_Database_Name
                         If CType(tblResult(1), Int32) = 1 Then
-                            cmbDatabaseName.DataSource = CType(tblResult(2), DataTable)
                             cmbDatabaseName.DisplayMember = "name"
                             cmbDatabaseName.ValueMember = "dbid"
+                            cmbDatabaseName.DataSource = CType(tblResult(2), DataTable)
                         Else
                             cmbDatabaseName.DataSource = Nothing
                         End If

@@ -24,6 +24,7 @@ Public Class ConnTests
         Dim main = ShowMain()
         Dim databases As New List(Of String), ok As MessageBoxAnswer = Nothing, fail As MessageBoxAnswer = Nothing
         OpenConn(main, Password, Sub(dlg)
+                                                 Assert.Equal("master", dlg.txtRootNamespace.Text)
                                                  databases.AddRange(CType(dlg.cmbDatabaseName.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("name").ToString))
                                                  dlg.cmbDatabaseName.Text = "Shop"
                                                  ok = New MessageBoxAnswer(DialogResult.OK)
