@@ -8,7 +8,7 @@ Public Class SqlSession
 
     Private Const Opts As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
     Private Shared ReadOnly StatementWords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
-        "select", "insert", "update", "delete", "create", "drop", "if", "use", "truncate"}
+        "select", "insert", "update", "delete", "create", "drop", "if", "use"}
 
     Private ReadOnly Engine As SqlEngine
     Private Cn As SqliteConnection
@@ -151,9 +151,8 @@ Public Class SqlSession
 
     ''' <summary>The T-SQL forms the program sends, in the SQLite forms that do the same.</summary>
     Private Function Translate(ByVal Sql As String) As String
-        Dim databases As String = String.Join(" UNION ALL ", Engine.DatabaseNames.Select(Function(n, i) String.Format("SELECT '{0}' AS name, {1} AS dbid", n.Replace("'", "''"), i + 1)))
         Sql = Regex.Replace(Sql, "(?<![\w'])N'", "'")
-        Sql = Regex.Replace(Sql, "\bmaster\s*\.\s*dbo\s*\.\s*sysdatabases\b", "(" & databases & ")", Opts)
+        Sql = Regex.Replace(Sql, "\bmaster\s*\.\s*dbo\s*\.\s*sysdatabases\b", Function(x) DatabaseList(), Opts)
         Sql = Regex.Replace(Sql, "\b(information_schema|sys)\s*\.\s*(\w+)", "$1_$2", Opts)
         Sql = Regex.Replace(Sql, "(\[dbo\]|\bdbo)\s*\.\s*", "", Opts)
         Sql = Regex.Replace(Sql, "'(\w+)'\s*=\s*((?:\w+\.)?(?:\[[^\]]+\]|\w+))", "$2 AS $1")
@@ -164,6 +163,11 @@ Public Class SqlSession
         Sql = Regex.Replace(Sql, "^delete\s+(?!from\b)", "DELETE FROM ", Opts)
         Sql = Regex.Replace(Sql, "\bgetdate\s*\(\s*\)", "CURRENT_TIMESTAMP", Opts)
         Return Sql
+    End Function
+
+    ''' <summary>master.dbo.sysdatabases: the databases the data folder holds, master first.</summary>
+    Private Function DatabaseList() As String
+        Return "(" & String.Join(" UNION ALL ", Engine.DatabaseNames.Select(Function(n, i) String.Format("SELECT '{0}' AS name, {1} AS dbid", n.Replace("'", "''"), i + 1))) & ")"
     End Function
 
     Private Shared Function StripComments(ByVal Sql As String) As String
