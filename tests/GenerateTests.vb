@@ -64,6 +64,12 @@ Public Class GenerateTests
         Assert.Equal(main.txtDAL.Text, File.ReadAllText(Path.Combine(folder, "DAL", "TblCustomer.cs")))
         Assert.False(Directory.Exists(Path.Combine(folder, "Facade")))
         Assert.StartsWith("Save 2 code file(s) successful!", box.Text)
+        box = New MessageBoxAnswer(DialogResult.No, DialogResult.No, DialogResult.OK)
+        main.txtBLL.Text = "changed"
+        main.btnSavetoFile.PerformClick()
+        Assert.StartsWith("Do you want to overwrite the file:", box.Texts(0))
+        Assert.StartsWith("Save 0 code file(s) successful!", box.Text)
+        Assert.NotEqual("changed", File.ReadAllText(Path.Combine(folder, "BLL", "TblCustomer.cs")))
 
         main.txtFileLocation.Text = Path.Combine(folder, "withFacade")
         Directory.CreateDirectory(main.txtFileLocation.Text)

@@ -93,19 +93,25 @@ Module StandIn
     End Sub
 End Module
 
-''' <summary>Answers the next message box with Answer and keeps its text.</summary>
+''' <summary>Answers the next message boxes, one answer each, and keeps their texts.</summary>
 Class MessageBoxAnswer
-    Public Text As String
+    Public ReadOnly Texts As New List(Of String)
 
-    Sub New(ByVal Answer As DialogResult)
+    Public ReadOnly Property Text As String
+        Get
+            Return Texts.LastOrDefault
+        End Get
+    End Property
+
+    Sub New(ByVal ParamArray Answers() As DialogResult)
         Dim formType As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
                                  Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType Is formType AndAlso f.Visible)
                                  If box Is Nothing Then Return
-                                 tmr.Stop()
-                                 Text = formType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
-                                 box.DialogResult = Answer
+                                 Texts.Add(formType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                                 If Texts.Count = Answers.Length Then tmr.Stop()
+                                 box.DialogResult = Answers(Texts.Count - 1)
                              End Sub
         tmr.Start()
     End Sub
