@@ -16,11 +16,17 @@ Public Class MainJobTests
     End Sub
 
     <Fact>
-    Sub CheckConnectReportsTheError()
+    Sub CheckConnectAndListingReportTheError()
         WriteCnn("Server=127.0.0.1," & Port() & ";Database=Shop;uid=sa;pwd=wrong")
         Dim main = ShowMain()
         main.bConnect.PerformClick()
         WaitFor(Function() main.staStatus.Text.Contains("Login failed for user 'sa'."))
+        main.staStatus.Text = ""
+        main.bExecute.PerformClick()
+        WaitFor(Function() main.staStatus.Text.Contains("Login failed for user 'sa'."))
+        Assert.Equal("", main.lblTotal.Text)
+        Assert.Equal(0, main.lstTable.Items.Count)
+        Assert.False(main.btnExcute.Enabled)
         main.Close()
     End Sub
 
