@@ -1,7 +1,6 @@
 ' The database side of the SQL Server stand-in: each database is a SQLite file in the data folder.
 ' T-SQL is answered by translating the statements the program and its scripts send into SQLite,
 ' with the catalog (sysobjects, information_schema, sys.columns) kept in tables of each database.
-Imports System.Data
 
 ''' <summary>A T-SQL error, sent to the client as a TDS ERROR token.</summary>
 Public Class TSqlException

@@ -1,7 +1,6 @@
 ' One client's work in the SQL Server stand-in: its current database, its transaction and its
 ' SCOPE_IDENTITY(). Batches are split into statements; CREATE TABLE, CREATE PROCEDURE, DROP, USE and
 ' CREATE DATABASE are carried out here, everything else is translated and run on SQLite.
-Imports System.Data
 
 Public Class SqlSession
     Implements IDisposable
@@ -14,7 +13,7 @@ Public Class SqlSession
     Private Cn As SqliteConnection
     Private ScopeIdentity As Object = DBNull.Value
     Public Database As String
-    Public InTransaction As Boolean
+    Private InTransaction As Boolean
 
     Public Sub New(ByVal Engine As SqlEngine, ByVal Database As String)
         Me.Engine = Engine
