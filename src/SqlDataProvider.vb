@@ -104,10 +104,11 @@ Public Class SqlDataProvider
         Dim ScriptList() As String
 
         Dim sqlError As String = ""
-        ' Batches are split on GO followed by CRLF, compared case-insensitively, so "A" & vbCrLf &
-        ' "GO" & vbCrLf & "B" gives two batches. A GO not followed by CRLF stays inside its batch.
-        SqlBatchDelimiter = "GO" & vbCrLf
-        ScriptList = Split(Script, SqlBatchDelimiter, , CompareMethod.Text)
+        ' Batches are split on a line that holds GO, after any spaces or tabs, followed by CRLF,
+        ' compared case-insensitively, so "A" & vbCrLf & "GO" & vbCrLf & "B" gives two batches. A GO
+        ' not followed by CRLF, or ending a longer word such as "Cargo", stays inside its batch.
+        SqlBatchDelimiter = "^[ \t]*GO" & vbCrLf
+        ScriptList = Regex.Split(Script, SqlBatchDelimiter, RegexOptions.IgnoreCase Or RegexOptions.Multiline)
 
         If UseTransactions Then
             ' Reading ConnectionString here runs init, which sets DatabaseOwner and
@@ -130,8 +131,8 @@ Public Class SqlDataProvider
                         Statement = Statement.Replace("{objectQualifier}", ObjectQualifier)
 
                         blnIgnoreError = False
-                        ' Only this transactional path removes the {IgnoreError} token; errors
-                        ' from such a batch are not recorded, so they do not cause a rollback.
+                        ' Errors from a batch that starts with the {IgnoreError} token are not
+                        ' recorded, so they do not cause a rollback.
                         If Statement.Trim.StartsWith("{IgnoreError}") Then
                             blnIgnoreError = True
                             Statement = Statement.Replace("{IgnoreError}", "")
@@ -163,10 +164,12 @@ Public Class SqlDataProvider
                 If Not Trim(Statement) = "" Then
                     Statement = Statement.Replace("{databaseOwner}", DatabaseOwner)
                     Statement = Statement.Replace("{objectQualifier}", ObjectQualifier)
+                    Dim blnIgnoreError As Boolean = Statement.Trim.StartsWith("{IgnoreError}")
+                    If blnIgnoreError Then Statement = Statement.Replace("{IgnoreError}", "")
                     Try
                         SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.Text, Statement)
                     Catch ex As SqlException
-                        sqlError &= ex.ToString & vbCrLf & vbCrLf & Statement & vbCrLf & vbCrLf
+                        If Not blnIgnoreError Then sqlError &= ex.ToString & vbCrLf & vbCrLf & Statement & vbCrLf & vbCrLf
                     End Try
                 End If
             Next
