@@ -576,6 +576,9 @@ Public Class DataTableManage
         CreateImportDAL, CreateSelectOneDALPrivate, CreateSelectOneTDAL)
         temp = temp.Replace("[", "{").Replace("]", "}").Replace("<<", "[").Replace(">>", "]")
         temp = temp.Replace("{" & TableName & "}", "[" & TableName & "]")
+        For i As Integer = 0 To FieldStructure.Rows.Count - 1
+            temp = temp.Replace("{" & FieldStructure.Rows(i)("COLUMN_NAME").ToString() & "}", "[" & FieldStructure.Rows(i)("COLUMN_NAME").ToString() & "]")
+        Next
         temp = temp.Replace("{#PageIndex}", "[#PageIndex]")
         Return temp
     End Function
@@ -644,7 +647,7 @@ Public Class DataTableManage
                         ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                     ElseIf IS_NULLABLE = "yes" And MapType(DATA_TYPE) IsNot GetType(Boolean) Then
                         If MapType(DATA_TYPE) Is GetType(String) Then
-                            ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ".Trim(), DBNull.Value)"
+                            ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & _sign_ & ", DBNull.Value)"
                         Else
                             ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                         End If
@@ -1011,7 +1014,7 @@ Public Class DataTableManage
     End Function
     Private Function CreateGetPagedTDAL() As String
         Dim temp As String = String.Empty
-        If strParam.Chars(4) = "1" Then
+        If strParam.Chars(6) = "1" Then
             temp = "         public override  DataTable {0}(ref string sErr,string WhereClause, string OrderBy, int PageIndex, int PageSize, out int Total)[" & vbCrLf
             temp &= "                Total=0;" & vbCrLf
 
@@ -1395,8 +1398,17 @@ Public Class DataTableManage
             Case "char"
                 ty = GetType(String)
                 Exit Select
-            Case "datetime"
+            Case "datetime", "date", "datetime2"
                 ty = GetType(DateTime)
+                Exit Select
+            Case "datetimeoffset"
+                ty = GetType(DateTimeOffset)
+                Exit Select
+            Case "time"
+                ty = GetType(TimeSpan)
+                Exit Select
+            Case "xml"
+                ty = GetType(String)
                 Exit Select
             Case "decimal"
                 ty = GetType(Decimal)
@@ -1423,7 +1435,7 @@ Public Class DataTableManage
                 ty = GetType(String)
                 Exit Select
             Case "numeric"
-                ty = GetType(Single)
+                ty = GetType(Decimal)
                 Exit Select
             Case "nvarchar"
                 ty = GetType(String)
@@ -1435,7 +1447,7 @@ Public Class DataTableManage
                 ty = GetType(DateTime)
                 Exit Select
             Case "smallint"
-                ty = GetType(Single)
+                ty = GetType(Int16)
                 Exit Select
             Case "smallmoney"
                 ty = GetType(Decimal)
@@ -1476,7 +1488,7 @@ Public Class DataTableManage
             Case "char"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
                 Exit Select
-            Case "datetime"
+            Case "datetime", "date", "datetime2", "datetimeoffset", "time", "xml"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
                 Exit Select
             Case "decimal"
@@ -1501,7 +1513,7 @@ Public Class DataTableManage
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
                 Exit Select
             Case "numeric"
-                temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
+                temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & NUMERIC_PRECISION & "," & NUMERIC_SCALE & ")"
                 Exit Select
             Case "nvarchar"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
@@ -1628,6 +1640,7 @@ Public Class DataTableManage
             End If
         Next
 
+        If where = "" Then Return ""
         s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "update {databaseOwner}{objectQualifier}[" & TableName & "] set " & Chr(13) & Chr(10) & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where) & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
@@ -1639,7 +1652,8 @@ Public Class DataTableManage
         Dim fields As String = ""
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If where = "" Then
-                where = TabV(4) & "+""" & GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(Chr(13) & Chr(10), "")
+                where = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(Chr(13) & Chr(10), "")
+                If where <> "" Then where = TabV(4) & "+""" & where
             Else
                 Dim st As String = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(Chr(13) & Chr(10), "")
                 If st <> "" Then
@@ -1651,6 +1665,7 @@ Public Class DataTableManage
             End If
         Next
 
+        If where = "" Then Return ""
         s = "update {databaseOwner}[" & TableName & "] set \r\n""" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & "\r\n""" & vbCrLf & IIf(where = "", "", TabV(4) & "+"" where \r\n""" & vbCrLf & where)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         Return s
@@ -1914,6 +1929,7 @@ Public Class DataTableManage
             fields_param = "   "
         End If
 
+        If where = "" Then Return ""
         s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where) & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
@@ -1938,6 +1954,7 @@ Public Class DataTableManage
                 fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
             End If
         Next
+        If where = "" Then Return ""
         s = "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         s = s.Replace(vbCr, "\r\n""")
@@ -2027,7 +2044,8 @@ Public Class DataTableManage
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
 
             If FieldStructure.Rows(i)("DATA_TYPE").ToString.Trim = "uniqueidentifier" Then
-                param(p) = System.Data.SqlTypes.SqlGuid.Parse(System.Guid.NewGuid.ToString)
+                If p > param.Length - 1 Then ReDim Preserve param(p)
+                param(p) = System.Guid.NewGuid
             End If
             If FieldStructure.Rows(i)("IDENT").ToString() <> "1" Then
                 If p <= param.Length - 1 Then

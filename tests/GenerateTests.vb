@@ -24,6 +24,8 @@ Public Class GenerateTests
         Assert.Contains("(@CustomerID=dbo.[tblCustomer].CustomerID)", main.txtResult.Text)
         Assert.Contains("namespace Demo", main.txtBLL.Text)
         Assert.Contains("procCustomer_add", main.txtDAL.Text)
+        Assert.DoesNotContain("GetPaged", main.txtDAL.Text)
+        Assert.DoesNotContain(".Trim()", main.txtDAL.Text)
         Assert.NotEqual("", main.txtFacade.Text)
         Assert.True(main.btnRun.Enabled)
 
@@ -42,6 +44,31 @@ Public Class GenerateTests
         Generate(main, "tblGone", Sub() SqlDataProvider.ExecuteNoneScript("DROP TABLE tblGone"))
         Assert.Equal("Data Table name ""tblGone"" not found in specific database!", main.staStatus.Text)
         main.Close()
+    End Sub
+
+    <Fact>
+    Sub GeneratedCodeFollowsColumnTypesKeysAndNames()
+        UseShop()
+        Assert.Equal("", SqlDataProvider.ExecuteNoneScript("CREATE TABLE tblNote (Name nvarchar(20) NOT NULL, NoteID int NOT NULL CONSTRAINT PK_tblNote PRIMARY KEY, Taken date NULL, Amount numeric(10,2) NULL, Hits smallint NULL)" & vbCrLf & "GO" & vbCrLf & "CREATE TABLE tblLog (Message nvarchar(50) NULL)"))
+        Try
+            Dim gen As New DataTableManage("tblNote", "dbo", "1111111", "Demo", False)
+            Assert.Contains("@Amount as numeric(10,2)", gen.strGenAddnew)
+            Assert.Contains("public DateTime? Taken", gen.strBLLClass)
+            Assert.Contains("public Decimal? Amount", gen.strBLLClass)
+            Assert.Contains("public Int16? Hits", gen.strBLLClass)
+            Dim embedded As String = New DataTableManage("tblNote", "dbo", "1111111", "Demo", True).strDALClass
+            Assert.Contains("[Name]= @Name", embedded)
+            Assert.DoesNotContain("{Name}", embedded)
+            Assert.DoesNotContain("+"" and ", embedded)
+
+            Dim keyless As New DataTableManage("tblLog", "dbo", "1111111", "Demo", True)
+            Assert.Equal("", keyless.strGenDelete)
+            Assert.Equal("", keyless.strGenUpdate)
+            Assert.DoesNotContain("delete dbo.[tblLog]", keyless.strDALClass)
+            Assert.DoesNotContain("update dbo.[tblLog]", keyless.strDALClass)
+        Finally
+            SqlDataProvider.ExecuteNoneScript("DROP TABLE tblNote" & vbCrLf & "GO" & vbCrLf & "DROP TABLE tblLog")
+        End Try
     End Sub
 
     <Fact>

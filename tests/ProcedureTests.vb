@@ -56,8 +56,26 @@ Public Class ProcedureTests
     End Sub
 
     <Fact>
+    Sub AddnewGivesUniqueidentifierColumnsANewGuid()
+        UseShop()
+        Assert.Equal("", SqlDataProvider.ExecuteNoneScript("CREATE TABLE tblTag (TagID int IDENTITY(1,1) NOT NULL CONSTRAINT PK_tblTag PRIMARY KEY, Label nvarchar(20) NOT NULL, TagGuid uniqueidentifier NOT NULL)"))
+        Try
+            Dim tags As New DataTableManage("tblTag", "dbo", "1111100", "Demo", False)
+            tags.Addnew({"red", Guid.Empty})
+            tags.Addnew({"blue"})
+            Dim rows = DataTableManage.ConvertDataReaderToDataTable(tags.GetDatas()).Rows
+            Assert.Equal(2, rows.Count)
+            Assert.NotEqual(Guid.Empty, rows(0)("TagGuid"))
+            Assert.NotEqual(rows(0)("TagGuid"), rows(1)("TagGuid"))
+        Finally
+            SqlDataProvider.ExecuteNoneScript("DROP TABLE tblTag")
+        End Try
+    End Sub
+
+    <Fact>
     Sub ScriptWithoutTransactionKeepsBatchesBeforeTheFailingOne()
         UseShop()
+        Assert.Equal("", SqlDataProvider.ExecuteNoneScript("select 1 as Cargo" & vbCrLf & "from tblOrderLine" & vbCrLf & "GO" & vbCrLf))
         Dim errors As String = SqlDataProvider.ExecuteNoneScript("CREATE TABLE tblKept (ID int NOT NULL)" & vbCrLf & "GO" & vbCrLf & "INSERT INTO tblMissing VALUES (1)" & vbCrLf & "GO" & vbCrLf)
         Assert.Contains("Invalid object name 'tblMissing'.", errors)
         Assert.Contains("INSERT INTO tblMissing", errors)
@@ -71,6 +89,8 @@ Public Class ProcedureTests
         Dim lines As New DataTableManage("tblOrderLine", "dbo", "1111100", "Demo", False)
         Assert.Equal("Tea", DataTableManage.ConvertDataReaderToDataTable(lines.GetData({1, 1})).Rows(0)("Product"))
         Assert.Equal("Not enough argument or too many argument!", Assert.Throws(Of ArgumentException)(Function() lines.GetData({1})).Message)
+        lines.Addnew({2, 1, "Cake", 3S, 1.5D})
+        Assert.Equal(3, CInt(DataTableManage.ConvertDataReaderToDataTable(lines.GetData({2, 1})).Rows(0)("Quantity")))
         Dim products As New DataTableManage("tblProduct", "dbo", "1111100", "Demo", False)
         Assert.Equal("Green tea", DataTableManage.ConvertDataReaderToDataTable(products.GetData({"TEA-0001"})).Rows(0)("Title"))
     End Sub
