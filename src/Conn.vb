@@ -168,7 +168,11 @@ Public Class Conn
         Select Case CInt(e.Argument)
             Case LVTask.Load_Server_Database
                 '''''/ return table of server
-                Dim tblServers As DataTable = SqlDataSourceEnumerator.Instance.GetDataSources
+                Dim tblServers As DataTable = Nothing
+                Try
+                    tblServers = SqlDataSourceEnumerator.Instance.GetDataSources
+                Catch ex As Exception
+                End Try
                 ReturnValue.Add(tblServers)
                 e.Result = ReturnValue
             Case LVTask.Load_Database_Name
@@ -192,11 +196,13 @@ Public Class Conn
                     Dim sqlCommand As New SqlClient.SqlCommand(stringselect, SqlConnection)
                     sqldataAdapter.SelectCommand = sqlCommand
                     sqldataAdapter.Fill(SqlDataSet)
+                    SqlConnection.Close()
                     SqlDataTable = SqlDataSet.Tables(0)
                     checkconnect = 1 'connect success
                     ReturnValue.Add(checkconnect)
                     ReturnValue.Add(SqlDataTable)
                 Catch ex As Exception
+                    ConnectString_Choosed_Before = String.Empty
                     ReturnValue.Add(checkconnect)
                 End Try
                 e.Result = ReturnValue
@@ -211,6 +217,7 @@ Public Class Conn
                     If SqlConnection.State <> ConnectionState.Open Then
                         SqlConnection.ConnectionString = ConnectString_Choosed
                         SqlConnection.Open()
+                        SqlConnection.Close()
                         checkconnect = 1
                         ReturnValue.Add(checkconnect)
                     End If
@@ -251,6 +258,7 @@ Public Class Conn
                 End Select
             End If
         Catch ex As Exception
+            MessageBox.Show(String.Format("An error occur:" & vbLf & " {0}", ex.Message), "Information", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub bwMain_ProgressChanged(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles bwMain.ProgressChanged
