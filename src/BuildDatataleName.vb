@@ -156,7 +156,7 @@ Public Class BuildDatataleName
             Para02 = txtQ4.Text
         End If
         lblQResult.Text = GetobjectQualifier(txtTableName.Text, {Method, Para01, Para02})
-
+        lblTtableName.Text = GetTableName(txtTableName.Text, lblQResult.Text, Method, txtTableprefix.Text, txtQ1.Text)
     End Sub
 
     Private Sub rad01_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad01.CheckedChanged

@@ -737,11 +737,11 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Joins with a backslash, then collapses doubled ones. "C:\out\" and "BLL" give "C:\out\BLL"
-    ''' rather than "C:\out\\BLL".
+    ''' Joins with one backslash. "C:\out\" and "BLL" give "C:\out\BLL" rather than "C:\out\\BLL",
+    ''' and a share path such as "\\server\out" keeps its leading double backslash.
     ''' </summary>
     Private Function CCF(ByVal s1 As String, ByVal s2 As String)
-        Return (s1 & "\" & s2).Replace("\\", "\")
+        Return s1.TrimEnd("\"c) & "\" & s2
     End Function
 
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
