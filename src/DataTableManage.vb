@@ -1641,7 +1641,7 @@ Public Class DataTableManage
         Next
 
         If where = "" Then Return ""
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "update {databaseOwner}{objectQualifier}[" & TableName & "] set " & Chr(13) & Chr(10) & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where) & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "update {databaseOwner}{objectQualifier}[" & TableName & "] set " & Chr(13) & Chr(10) & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & Chr(13) & Chr(10) & " where " & where & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1666,7 +1666,7 @@ Public Class DataTableManage
         Next
 
         If where = "" Then Return ""
-        s = "update {databaseOwner}[" & TableName & "] set \r\n""" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & "\r\n""" & vbCrLf & IIf(where = "", "", TabV(4) & "+"" where \r\n""" & vbCrLf & where)
+        s = "update {databaseOwner}[" & TableName & "] set \r\n""" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & "\r\n""" & vbCrLf & TabV(4) & "+"" where \r\n""" & vbCrLf & where
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         Return s
     End Function
@@ -1930,7 +1930,7 @@ Public Class DataTableManage
         End If
 
         If where = "" Then Return ""
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where) & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & " where " & where & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1955,7 +1955,7 @@ Public Class DataTableManage
             End If
         Next
         If where = "" Then Return ""
-        s = "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where)
+        s = "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & " where " & where
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         s = s.Replace(vbCr, "\r\n""")
         s = s.Replace(vbLf, TabV(4) & "+""")
