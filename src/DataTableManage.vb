@@ -133,7 +133,7 @@ Public Class DataTableManage
     End Function
     Private Function CreateBLLAsbstract() As String
         If Verify() Then CodeCommet = "/*Created:" & Now.ToString("MM/dd/yyyy") & vbCrLf & "Author:" & _FullName & vbCrLf & "*/" & vbCrLf
-        Dim st As String = CodeCommet & "/*Filename: " & Chr(92) & "BLL" & Chr(92) & "{1}.cs */" & vbCrLf
+        Dim st As String = CodeCommet & "/*Filename: \BLL\{1}.cs */" & vbCrLf
         st &= "using System;" & vbCrLf
         st &= "using System.Collections.Generic;" & vbCrLf
         st &= "using System.Data;" & vbCrLf
@@ -216,9 +216,9 @@ Public Class DataTableManage
             Dim COLUMN_NAME As String = FieldStructure.Rows(i)("COLUMN_NAME").ToString()
             Dim IS_NULLABLE As String = FieldStructure.Rows(i)("IS_NULLABLE").ToString()
             If ret = String.Empty Then
-                ret = Chr(13) & Chr(10) & TabV(space) & "private " & MapTypeText(DATA_TYPE, IS_NULLABLE) & " _" & COLUMN_NAME & ";"
+                ret = vbCrLf & TabV(space) & "private " & MapTypeText(DATA_TYPE, IS_NULLABLE) & " _" & COLUMN_NAME & ";"
             Else
-                ret &= Chr(13) & Chr(10) & TabV(space) & "private " & MapTypeText(DATA_TYPE, IS_NULLABLE) & " _" & COLUMN_NAME & ";"
+                ret &= vbCrLf & TabV(space) & "private " & MapTypeText(DATA_TYPE, IS_NULLABLE) & " _" & COLUMN_NAME & ";"
             End If
         Next
 
@@ -556,7 +556,7 @@ Public Class DataTableManage
     Function CreateDAL() As String
         If Verify() Then CodeCommet = "/*Created:" & Now.ToString("MM/dd/yyyy") & vbCrLf & "Author:" & _FullName & vbCrLf & "*/" & vbCrLf
         Dim temp As String = CodeCommet
-        temp &= "/*Filename: " & Chr(92) & "DAL" & Chr(92) & "{1}.cs */" & vbCrLf
+        temp &= "/*Filename: \DAL\{1}.cs */" & vbCrLf
         temp &= "using System;" & vbCrLf
         temp &= "using System.Collections.Generic;" & vbCrLf
         temp &= "using System.Text;" & vbCrLf
@@ -984,7 +984,7 @@ Public Class DataTableManage
             CONSTRAINT_NAME = ";" & CONSTRAINT_NAME
             If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
 
-                ret &= "dt.Columns<<" & Chr(34) & COLUMN_NAME & Chr(34) & ">>,"
+                ret &= "dt.Columns<<""" & COLUMN_NAME & """>>,"
 
             End If
         Next
@@ -1083,7 +1083,7 @@ Public Class DataTableManage
     Function CreateFacade() As String
         If Verify() Then CodeCommet = "/*Created:" & Now.ToString("MM/dd/yyyy") & vbCrLf & "Author:" & _FullName & vbCrLf & "*/" & vbCrLf
         Dim temp As String = CodeCommet
-        temp &= "/*Filename: " & Chr(92) & "Facade" & Chr(92) & "{1}Facade.cs */" & vbCrLf
+        temp &= "/*Filename: \Facade\{1}Facade.cs */" & vbCrLf
         temp &= "using System;" & vbCrLf
         temp &= "using System.Collections.Generic;" & vbCrLf
         temp &= "using System.Text;" & vbCrLf
@@ -1565,12 +1565,12 @@ Public Class DataTableManage
     Private Function GenWhere(ByVal COLUMN_NAME As String, ByVal CONSTRAINT_NAME As String) As String
         CONSTRAINT_NAME = ";" & CONSTRAINT_NAME
         If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
-            Return Chr(9) & "(@" & COLUMN_NAME & "={databaseOwner}{objectQualifier}[" & TableName & "]." & COLUMN_NAME & ")" & Chr(13) & Chr(10)
+            Return vbTab & "(@" & COLUMN_NAME & "={databaseOwner}{objectQualifier}[" & TableName & "]." & COLUMN_NAME & ")" & vbCrLf
         End If
         Return ""
     End Function
     Private Function GenDrop(ByVal FunctionName As String) As String
-        Return "if exists (select * from dbo.sysobjects where id = object_id(N'{databaseOwner}{objectQualifier}[" & FunctionName & "]') and OBJECTPROPERTY(id, N'IsProcedure') = 1)" & Chr(13) & Chr(10) & "drop procedure {databaseOwner}{objectQualifier}[" & FunctionName & "]" & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10) & ScriptComment & "CREATE procedure {databaseOwner}{objectQualifier}[" & FunctionName & "]" & Chr(13) & Chr(10)
+        Return "if exists (select * from dbo.sysobjects where id = object_id(N'{databaseOwner}{objectQualifier}[" & FunctionName & "]') and OBJECTPROPERTY(id, N'IsProcedure') = 1)" & vbCrLf & "drop procedure {databaseOwner}{objectQualifier}[" & FunctionName & "]" & vbCrLf & "GO" & vbCrLf & ScriptComment & "CREATE procedure {databaseOwner}{objectQualifier}[" & FunctionName & "]" & vbCrLf
     End Function
     Private Function GenCreateAddNewScript() As String
         Dim s As String = ""
@@ -1582,15 +1582,15 @@ Public Class DataTableManage
 
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If FieldStructure.Rows(i)("IDENT").ToString() = "0" Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
                 fields &= ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME")) & ","
                 values &= "@" & FieldStructure.Rows(i)("COLUMN_NAME") & ","
             End If
         Next
 
 
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "insert into {databaseOwner}{objectQualifier}[" & TableName & "](" & Chr(13) & Chr(10) & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & ")" & Chr(13) & Chr(10) & "values(" & Chr(13) & Chr(10) & vbTab & Left(values, values.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & ")" & IIf(isHaveIdentityCol, Chr(13) & Chr(10) & "select SCOPE_IDENTITY()" & Chr(13) & Chr(10), "")
-        s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".") & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & vbCrLf & " as " & vbCrLf & "insert into {databaseOwner}{objectQualifier}[" & TableName & "](" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & vbCrLf & vbTab) & ")" & vbCrLf & "values(" & vbCrLf & vbTab & Left(values, values.Length - 1).Replace(",", "," & vbCrLf & vbTab) & ")" & IIf(isHaveIdentityCol, vbCrLf & "select SCOPE_IDENTITY()" & vbCrLf, "")
+        s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".") & vbCrLf & "GO" & vbCrLf
 
         Return s
     End Function
@@ -1609,7 +1609,7 @@ Public Class DataTableManage
         Next
 
 
-        s = "insert into {databaseOwner}{objectQualifier}[" & TableName & "](\r\n""" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & ")\r\n""" & vbCrLf & TabV(4) & "+""values(\r\n""" & vbCrLf & vbTab & Left(values, values.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & ")\r\n" & IIf(isHaveIdentityCol, Chr(34) & vbCrLf & TabV(4) & "+""select SCOPE_IDENTITY()", "")
+        s = "insert into {databaseOwner}{objectQualifier}[" & TableName & "](\r\n""" & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & ")\r\n""" & vbCrLf & TabV(4) & "+""values(\r\n""" & vbCrLf & vbTab & Left(values, values.Length - 1).Replace(",", ",\r\n""" & vbCrLf & vbTab) & ")\r\n" & IIf(isHaveIdentityCol, """" & vbCrLf & TabV(4) & "+""select SCOPE_IDENTITY()", "")
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         s = s.Replace("{databaseOwner}", SqlDataProvider.DatabaseOwner).Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
 
@@ -1632,7 +1632,7 @@ Public Class DataTableManage
                 End If
             End If
             If Not (FieldStructure.Rows(i)("IDENT").ToString() = "1" And Not (IsPrimaryKey(i) Or IsUnique(i) And Not isHavePrimaryKey)) Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
             End If
             If FieldStructure.Rows(i)("IDENT").ToString() <> "1" Then
                 fields &= ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME")) & "= @" & FieldStructure.Rows(i)("COLUMN_NAME") & ","
@@ -1641,7 +1641,7 @@ Public Class DataTableManage
         Next
 
         If where = "" Then Return ""
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "update {databaseOwner}{objectQualifier}[" & TableName & "] set " & Chr(13) & Chr(10) & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & Chr(13) & Chr(10) & vbTab) & Chr(13) & Chr(10) & " where " & where & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & vbCrLf & " as " & vbCrLf & "update {databaseOwner}{objectQualifier}[" & TableName & "] set " & vbCrLf & vbTab & Left(fields, fields.Length - 1).Replace(",", "," & vbCrLf & vbTab) & vbCrLf & " where " & where & vbCrLf & "GO" & vbCrLf
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1652,10 +1652,10 @@ Public Class DataTableManage
         Dim fields As String = ""
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If where = "" Then
-                where = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(Chr(13) & Chr(10), "")
+                where = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(vbCrLf, "")
                 If where <> "" Then where = TabV(4) & "+""" & where
             Else
-                Dim st As String = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(Chr(13) & Chr(10), "")
+                Dim st As String = GenWhere(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("CONSTRAINT_NAME")).Replace(vbCrLf, "")
                 If st <> "" Then
                     where &= " \r\n""" & vbCrLf & TabV(4) & "+"" and \r\n""" & vbCrLf & TabV(4) & "+""" & st
                 End If
@@ -1797,9 +1797,9 @@ Public Class DataTableManage
         Dim where As String = ""
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If fields = "" Then
-                fields = Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields = vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             Else
-                fields &= Chr(44) & Chr(13) & Chr(10) & Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields &= "," & vbCrLf & vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             End If
 
             If where = "" Then
@@ -1812,14 +1812,14 @@ Public Class DataTableManage
             End If
             Dim CONSTRAINT_NAME As String = ";" & FieldStructure.Rows(i)("CONSTRAINT_NAME").ToString()
             If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
             End If
         Next
         If fields_param = "" Then
             fields_param = "    "
         End If
 
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "select " & fields & Chr(13) & Chr(10) & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where) & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & vbCrLf & " as " & vbCrLf & "select " & fields & vbCrLf & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & vbCrLf & IIf(where = "", "", " where " & where) & vbCrLf & "GO" & vbCrLf
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1831,9 +1831,9 @@ Public Class DataTableManage
         Dim where As String = ""
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If fields = "" Then
-                fields = Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields = vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             Else
-                fields &= Chr(44) & Chr(13) & Chr(10) & Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields &= "," & vbCrLf & vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             End If
 
             If where = "" Then
@@ -1846,14 +1846,14 @@ Public Class DataTableManage
             End If
             Dim CONSTRAINT_NAME As String = ";" & FieldStructure.Rows(i)("CONSTRAINT_NAME").ToString()
             If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
             End If
         Next
         If fields_param = "" Then
             fields_param = "    "
         End If
 
-        s = "select " & fields & Chr(13) & Chr(10) & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & IIf(where = "", "", " where " & where)
+        s = "select " & fields & vbCrLf & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & vbCrLf & IIf(where = "", "", " where " & where)
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         s = s.Replace(vbCr, "\r\n""")
         s = s.Replace(vbLf, TabV(4) & "+""")
@@ -1871,14 +1871,14 @@ Public Class DataTableManage
 
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If fields = "" Then
-                fields = Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields = vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             Else
-                fields &= Chr(44) & Chr(13) & Chr(10) & Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields &= "," & vbCrLf & vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             End If
         Next
 
 
-        s = DropStr & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "select " & fields & Chr(13) & Chr(10) & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & vbCrLf & " as " & vbCrLf & "select " & fields & vbCrLf & " from  {databaseOwner}{objectQualifier}[" & TableName & "]" & vbCrLf & "GO" & vbCrLf
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1889,13 +1889,13 @@ Public Class DataTableManage
 
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
             If fields = "" Then
-                fields = Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields = vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             Else
-                fields &= Chr(44) & Chr(13) & Chr(10) & Chr(9) & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
+                fields &= "," & vbCrLf & vbTab & ReplaceKeyField(FieldStructure.Rows(i)("COLUMN_NAME"))
             End If
         Next
 
-        s = "select " & fields & Chr(13) & Chr(10) & " from  {databaseOwner}{objectQualifier}[" & TableName & "]"
+        s = "select " & fields & vbCrLf & " from  {databaseOwner}{objectQualifier}[" & TableName & "]"
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
 
         s = s.Replace(vbCr, "\r\n""")
@@ -1922,7 +1922,7 @@ Public Class DataTableManage
             End If
             Dim CONSTRAINT_NAME As String = ";" & FieldStructure.Rows(i)("CONSTRAINT_NAME").ToString()
             If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
             End If
         Next
         If fields_param = "" Then
@@ -1930,7 +1930,7 @@ Public Class DataTableManage
         End If
 
         If where = "" Then Return ""
-        s = DropStr & Left(fields_param, fields_param.Length - 3) & Chr(13) & Chr(10) & " as " & Chr(13) & Chr(10) & "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & " where " & where & Chr(13) & Chr(10) & "GO" & Chr(13) & Chr(10)
+        s = DropStr & Left(fields_param, fields_param.Length - 3) & vbCrLf & " as " & vbCrLf & "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & vbCrLf & " where " & where & vbCrLf & "GO" & vbCrLf
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".")
         Return s
     End Function
@@ -1951,11 +1951,11 @@ Public Class DataTableManage
             End If
             Dim CONSTRAINT_NAME As String = ";" & FieldStructure.Rows(i)("CONSTRAINT_NAME").ToString()
             If CONSTRAINT_NAME.IndexOf(";PK_") > -1 Or (CONSTRAINT_NAME.IndexOf(";IX_") > -1 And Not isHavePrimaryKey) Then
-                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & Chr(13) & Chr(10)
+                fields_param &= GenParam(FieldStructure.Rows(i)("COLUMN_NAME"), FieldStructure.Rows(i)("DATA_TYPE"), FieldStructure.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), FieldStructure.Rows(i)("NUMERIC_PRECISION"), FieldStructure.Rows(i)("NUMERIC_SCALE")) & "," & vbCrLf
             End If
         Next
         If where = "" Then Return ""
-        s = "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & Chr(13) & Chr(10) & " where " & where
+        s = "delete {databaseOwner}{objectQualifier}[" & TableName & "]" & vbCrLf & " where " & where
         s = s.Replace("{databaseOwner}", FieldStructure.Rows(0)("TABLE_SCHEMA").ToString() & ".").Replace("{objectQualifier}", SqlDataProvider.ObjectQualifier)
         s = s.Replace(vbCr, "\r\n""")
         s = s.Replace(vbLf, TabV(4) & "+""")
