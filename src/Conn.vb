@@ -123,7 +123,6 @@ Public Class Conn
             Try
                 dsConfig.ReadXml(filename)
                 If dsConfig.Tables.Count > 0 AndAlso dsConfig.Tables(0).Rows.Count = 1 Then
-                    Dim i As Int32 = 0
                     Dim typeConnect As Int32 = Convert.ToInt32(dsConfig.Tables(0).Rows(0)("ConType"))
                     If typeConnect = 0 Then
                         radOp1.Checked = True

@@ -157,8 +157,7 @@ Public Class DataTableManage
         st &= "{2}"
         st &= "    ]" & vbCrLf
         st &= "]" & vbCrLf
-        Dim st1 As Object = BaseClassName()
-        st = String.Format(st, RootNameSpace, st1, "{0}")
+        st = String.Format(st, RootNameSpace, BaseClassName(), "{0}")
         st = String.Format(st, CreateImportAsbstract() & CreateAddAsbstract() & CreateAddAsbstract_Transact() & CreateUpdateAsbstract() & CreateUpdateAsbstract_Transact() & CreateDeleteAsbstract() & CreateDeleteAsbstract_Transact() & CreateGetOneAsbstract() & CreateGetOneTAsbstract() & CreateGetAllAsbstract() & CreateGetAllTAsbstract() & CreateGePagedAsbstract() & CreateGePagedTAsbstract())
         st = st.Replace("[", "{").Replace("]", "}").Replace("<<", "[").Replace(">>", "]")
         Return st
@@ -258,7 +257,6 @@ Public Class DataTableManage
         Dim ret As String = String.Empty
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
 
-            Dim DATA_TYPE As String = FieldStructure.Rows(i)("DATA_TYPE").ToString()
             Dim COLUMN_NAME As String = FieldStructure.Rows(i)("COLUMN_NAME").ToString()
 
             If ret = String.Empty Then
@@ -329,7 +327,6 @@ Public Class DataTableManage
 
         ret &= Space(10) & "]" & vbCrLf
         ret &= Space(7) & "]" & vbCrLf
-        Dim col As String = String.Empty
         Dim val As String = String.Empty
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
 
@@ -352,7 +349,6 @@ Public Class DataTableManage
 
         ret &= Space(10) & "]" & vbCrLf
         ret &= Space(7) & "]" & vbCrLf
-        Dim col As String = String.Empty
         Dim val As String = String.Empty
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
 
@@ -440,8 +436,7 @@ Public Class DataTableManage
         Dim temp As String = String.Empty
         If strParam.Chars(2) = "1" Then
             temp = "         public abstract string {0}({1});"
-            Dim st As Object = TypeParamValue()
-            temp = String.Format(temp, BaseClassFunctionName("Delete"), st)
+            temp = String.Format(temp, BaseClassFunctionName("Delete"), TypeParamValue())
             temp &= vbCrLf
         End If
         Return temp
@@ -450,8 +445,7 @@ Public Class DataTableManage
         Dim temp As String = String.Empty
         If strParam.Chars(2) = "1" Then
             temp = "         public abstract string {0}(ref System.Data.SqlClient.SqlTransaction Transaction,{1});"
-            Dim st As Object = TypeParamValue()
-            temp = String.Format(temp, BaseClassFunctionName("Delete"), st)
+            temp = String.Format(temp, BaseClassFunctionName("Delete"), TypeParamValue())
             temp &= vbCrLf
         End If
         Return temp
@@ -460,8 +454,7 @@ Public Class DataTableManage
         Dim temp As String = String.Empty
         If strParam.Chars(3) = "1" Then
             temp = "         public abstract {2} {0}({1},ref string sErr);"
-            Dim st As Object = TypeParamValue()
-            temp = String.Format(temp, BaseClassFunctionName("Get"), st, BaseClassName2())
+            temp = String.Format(temp, BaseClassFunctionName("Get"), TypeParamValue(), BaseClassName2())
             temp &= vbCrLf
         End If
         Return temp
@@ -471,8 +464,7 @@ Public Class DataTableManage
         Dim temp As String = String.Empty
         If strParam.Chars(3) = "1" Then
             temp = "         public abstract DataTable {0}({1},ref string sErr);"
-            Dim st As Object = TypeParamValue()
-            temp = String.Format(temp, BaseClassFunctionName("GetT"), st)
+            temp = String.Format(temp, BaseClassFunctionName("GetT"), TypeParamValue())
             temp &= vbCrLf
         End If
         Return temp
@@ -1109,7 +1101,6 @@ Public Class DataTableManage
     Private Function ParamFacadeKeyValue() As String
         Dim ret As String = String.Empty
         For i As Integer = 0 To FieldStructure.Rows.Count - 1
-            Dim DATA_TYPE As String = FieldStructure.Rows(i)("DATA_TYPE").ToString()
             Dim CONSTRAINT_NAME As String = FieldStructure.Rows(i)("CONSTRAINT_NAME").ToString()
             Dim COLUMN_NAME As String = FieldStructure.Rows(i)("COLUMN_NAME").ToString()
             CONSTRAINT_NAME = ";" & CONSTRAINT_NAME
@@ -1730,7 +1721,6 @@ Public Class DataTableManage
     End Function
     Private Function GetPagedEmbeddedSQL() As String
         Dim temp As String = ""
-        Dim DropStr As String = GenDrop(GenFunctionName(TableName, "GetPaged"))
 
         Dim fields_param As String = ""
         Dim fields As String = ""
