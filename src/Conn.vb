@@ -87,7 +87,7 @@ Public Class Conn
                     Dim j As Int32 = 0
                     While j < tblConfigs.Columns.Count
                         tblConfigs.Rows(0)(j) = tblConfigs.Rows(0)(j)
-                        Math.Min(System.Threading.Interlocked.Increment(j), j - 1) ' Or else j += 1
+                        j += 1
                     End While
                     dsConfig.Tables.Add(tblConfigs)
                     dsConfig.WriteXml(Application.StartupPath & "\cnn.dat", XmlWriteMode.WriteSchema)

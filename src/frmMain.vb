@@ -426,7 +426,7 @@ Public Class frmMain
         End If
         Embedded = chkEmbedded.Checked
         ' Only Enter starts generation, and other keys keep their normal list behaviour.
-        If e.KeyChar = Microsoft.VisualBasic.Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             param = GetParam()
             While BackgroundWorker1.IsBusy
                 Application.DoEvents()
