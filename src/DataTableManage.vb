@@ -576,7 +576,7 @@ Public Class DataTableManage
     End Function
     Private Function ParamDALValue(ByVal IncludeIdentityCOL As Boolean) As String
         Dim ret As String = String.Empty
-        Dim _sign_ As String = ""
+        Dim stringSuffix As String = ""
         If Embedded Then
             For i As Integer = 0 To FieldStructure.Rows.Count - 1
                 Dim DATA_TYPE As String = FieldStructure.Rows(i)("DATA_TYPE").ToString()
@@ -589,13 +589,13 @@ Public Class DataTableManage
                             ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value))"
                         ElseIf IS_NULLABLE = "yes" And MapType(DATA_TYPE) IsNot GetType(Boolean) Then
                             If MapType(DATA_TYPE) Is GetType(String) Then
-                                ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & _sign_ & ", DBNull.Value))"
+                                ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & stringSuffix & ", DBNull.Value))"
                             Else
                                 ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value))"
                             End If
 
                         ElseIf MapType(DATA_TYPE) Is GetType(String) Then
-                            ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & _sign_ & ")"
+                            ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & stringSuffix & ")"
                         Else
                             ret = vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & ")"
                         End If
@@ -603,12 +603,12 @@ Public Class DataTableManage
                         ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value))"
                     ElseIf IS_NULLABLE = "yes" And MapType(DATA_TYPE) IsNot GetType(Boolean) Then
                         If MapType(DATA_TYPE) Is GetType(String) Then
-                            ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & _sign_ & ", DBNull.Value))"
+                            ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & stringSuffix & ", DBNull.Value))"
                         Else
                             ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value))"
                         End If
                     ElseIf MapType(DATA_TYPE) Is GetType(String) Then
-                        ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & _sign_ & ")"
+                        ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & stringSuffix & ")"
                     Else
                         ret &= "," & vbCrLf & TabV(5) & "new SqlParameter(""@" & COLUMN_NAME & """,objEntr." & COLUMN_NAME & ")"
                     End If
@@ -626,12 +626,12 @@ Public Class DataTableManage
                             ret = vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                         ElseIf IS_NULLABLE = "yes" And MapType(DATA_TYPE) IsNot GetType(Boolean) Then
                             If MapType(DATA_TYPE) Is GetType(String) Then
-                                ret = vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & _sign_ & ", DBNull.Value)"
+                                ret = vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & stringSuffix & ", DBNull.Value)"
                             Else
                                 ret = vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                             End If
                         ElseIf MapType(DATA_TYPE) Is GetType(String) Then
-                            ret = vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME & _sign_
+                            ret = vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME & stringSuffix
                         Else
                             ret = vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME
                         End If
@@ -639,12 +639,12 @@ Public Class DataTableManage
                         ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                     ElseIf IS_NULLABLE = "yes" And MapType(DATA_TYPE) IsNot GetType(Boolean) Then
                         If MapType(DATA_TYPE) Is GetType(String) Then
-                            ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & _sign_ & ", DBNull.Value)"
+                            ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & stringSuffix & ", DBNull.Value)"
                         Else
                             ret &= "," & vbCrLf & TabV(5) & "Null.GetNull(objEntr." & COLUMN_NAME & ", DBNull.Value)"
                         End If
                     ElseIf MapType(DATA_TYPE) Is GetType(String) Then
-                        ret &= "," & vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME & _sign_
+                        ret &= "," & vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME & stringSuffix
                     Else
                         ret &= "," & vbCrLf & TabV(5) & "objEntr." & COLUMN_NAME
                     End If

@@ -13,12 +13,12 @@ Public Class frmMain
         btnRun.Enabled = False
         btnSaveTSQL.Enabled = False
         btnSavetoFile.Enabled = False
-        Dim strDateSetFile As String = Application.StartupPath & "\cnn.dat"
+        Dim strDataSetFile As String = Application.StartupPath & "\cnn.dat"
         txtFileLocation.Text = Application.StartupPath
-        If IO.File.Exists(strDateSetFile) Then
+        If IO.File.Exists(strDataSetFile) Then
             Dim DS As New DataSet
             Try
-                DS.ReadXml(strDateSetFile)
+                DS.ReadXml(strDataSetFile)
                 If DS.Tables.Count > 0 Then
                     If DS.Tables(0).Rows.Count = 1 Then
                         Me.bConnectString.Text = DS.Tables(0).Rows(0).Item("ConnectString").ToString
@@ -542,11 +542,11 @@ Public Class frmMain
         If connForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The connection dialog is expected to have written cnn.dat. The form is refreshed
             ' from that file only when the dialog returns OK.
-            Dim strDateSetFile As String = Application.StartupPath & "\cnn.dat"
-            If IO.File.Exists(strDateSetFile) Then
+            Dim strDataSetFile As String = Application.StartupPath & "\cnn.dat"
+            If IO.File.Exists(strDataSetFile) Then
                 Dim DS As New DataSet
                 Try
-                    DS.ReadXml(strDateSetFile)
+                    DS.ReadXml(strDataSetFile)
                     If DS.Tables.Count > 0 Then
                         ' Settings are applied only when the file holds exactly one row. A missing
                         ' column or unreadable XML is swallowed and leaves the fields unchanged.
@@ -624,9 +624,9 @@ Public Class frmMain
             Return
         End If
         ' Build the BLL, DAL and Facade folder paths
-        Dim path1 As String = CCF(txtFileLocation.Text, "BLL")
-        Dim path2 As String = CCF(txtFileLocation.Text, "DAL")
-        Dim path3 As String = CCF(txtFileLocation.Text, "Facade")
+        Dim path1 As String = JoinPath(txtFileLocation.Text, "BLL")
+        Dim path2 As String = JoinPath(txtFileLocation.Text, "DAL")
+        Dim path3 As String = JoinPath(txtFileLocation.Text, "Facade")
         If Not System.IO.Directory.Exists(path1) Then
             System.IO.Directory.CreateDirectory(path1)
         End If
@@ -635,7 +635,7 @@ Public Class frmMain
         End If
         Dim count As Integer = 0
         ' Save BLL File
-        path1 = CCF(path1, strTblFilename & ".cs")
+        path1 = JoinPath(path1, strTblFilename & ".cs")
         Dim canSavePath1 As Boolean = False
         If System.IO.File.Exists(path1) Then
             If MsgBox("Do you want to overwrite the file:" & vbCrLf & String.Format("{0}", path1), MsgBoxStyle.YesNo) = vbYes Then
@@ -667,7 +667,7 @@ Public Class frmMain
         End If
 
         ' Save DAL File
-        path2 = CCF(path2, strTblFilename & ".cs")
+        path2 = JoinPath(path2, strTblFilename & ".cs")
         Dim canSavePath2 As Boolean = False
         If System.IO.File.Exists(path2) Then
             If MsgBox("Do you want to overwrite the file:" & vbCrLf & String.Format("{0}", path2), MsgBoxStyle.YesNo) = vbYes Then
@@ -701,7 +701,7 @@ Public Class frmMain
             If System.IO.Directory.Exists(path3) = False Then
                 System.IO.Directory.CreateDirectory(path3)
             End If
-            path3 = CCF(path3, strTblFilename & ".cs")
+            path3 = JoinPath(path3, strTblFilename & ".cs")
             Dim canSavePath3 As Boolean = False
             If System.IO.File.Exists(path3) Then
                 If MsgBox("Do you want to overwrite the file:" & vbCrLf & String.Format("{0}", path3), MsgBoxStyle.YesNo) = vbYes Then
@@ -740,7 +740,7 @@ Public Class frmMain
     ''' Joins with one backslash. "C:\out\" and "BLL" give "C:\out\BLL" rather than "C:\out\\BLL",
     ''' and a share path such as "\\server\out" keeps its leading double backslash.
     ''' </summary>
-    Private Function CCF(ByVal s1 As String, ByVal s2 As String)
+    Private Function JoinPath(ByVal s1 As String, ByVal s2 As String)
         Return s1.TrimEnd("\"c) & "\" & s2
     End Function
 
@@ -782,7 +782,7 @@ Public Class frmMain
         End If
         Dim count As Integer = 0
         Dim FileName As String = String.Empty
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("Add") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("Add") & ".sql")
         If TsqlResult(1) <> "" Then
             ' Existing .sql files are replaced without asking, unlike the code files. Empty
             ' scripts are skipped and not counted.
@@ -791,28 +791,28 @@ Public Class frmMain
             TextWriter.Close()
             count += 1
         End If
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("Update") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("Update") & ".sql")
         If TsqlResult(2) <> "" Then
             Dim TextWriter As System.IO.TextWriter = New System.IO.StreamWriter(FileName)
             TextWriter.Write(TsqlResult(2))
             TextWriter.Close()
             count += 1
         End If
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("Delete") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("Delete") & ".sql")
         If TsqlResult(3) <> "" Then
             Dim TextWriter As System.IO.TextWriter = New System.IO.StreamWriter(FileName)
             TextWriter.Write(TsqlResult(3))
             TextWriter.Close()
             count += 1
         End If
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("Get") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("Get") & ".sql")
         If TsqlResult(4) <> "" Then
             Dim TextWriter As System.IO.TextWriter = New System.IO.StreamWriter(FileName)
             TextWriter.Write(TsqlResult(4))
             TextWriter.Close()
             count += 1
         End If
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("GetAll") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("GetAll") & ".sql")
         If TsqlResult(5) <> "" Then
             Dim TextWriter As System.IO.TextWriter = New System.IO.StreamWriter(FileName)
             TextWriter.Write(TsqlResult(5))
@@ -820,7 +820,7 @@ Public Class frmMain
             count += 1
         End If
 
-        FileName = CCF(txtDefaultTSQLPath.Text, GenFunctionName("GetPaged") & ".sql")
+        FileName = JoinPath(txtDefaultTSQLPath.Text, GenFunctionName("GetPaged") & ".sql")
         If TsqlResult(10) <> "" Then
             Dim TextWriter As System.IO.TextWriter = New System.IO.StreamWriter(FileName)
             TextWriter.Write(TsqlResult(10))
