@@ -1388,88 +1388,60 @@ Public Class DataTableManage
         Select Case DATA_TYPE
             Case "char"
                 ty = GetType(String)
-                Exit Select
             Case "datetime", "date", "datetime2"
                 ty = GetType(DateTime)
-                Exit Select
             Case "datetimeoffset"
                 ty = GetType(DateTimeOffset)
-                Exit Select
             Case "time"
                 ty = GetType(TimeSpan)
-                Exit Select
             Case "xml"
                 ty = GetType(String)
-                Exit Select
             Case "decimal"
                 ty = GetType(Decimal)
-                Exit Select
             Case "float"
                 ty = GetType(Double)
-                Exit Select
             Case "image"
                 ty = GetType(Byte())
-                Exit Select
             Case "int"
                 ty = GetType(Integer)
-                Exit Select
             Case "money"
                 ty = GetType(Decimal)
-                Exit Select
             Case "bigint"
                 ty = GetType(Int64)
-                Exit Select
             Case "nchar"
                 ty = GetType(String)
-                Exit Select
             Case "ntext"
                 ty = GetType(String)
-                Exit Select
             Case "numeric"
                 ty = GetType(Decimal)
-                Exit Select
             Case "nvarchar"
                 ty = GetType(String)
-                Exit Select
             Case "real"
                 ty = GetType(Single)
-                Exit Select
             Case "smalldatetime"
                 ty = GetType(DateTime)
-                Exit Select
             Case "smallint"
                 ty = GetType(Int16)
-                Exit Select
             Case "smallmoney"
                 ty = GetType(Decimal)
-                Exit Select
             Case "sql_variant"
                 ty = GetType(Byte())
-                Exit Select
             Case "text"
                 ty = GetType(String)
-                Exit Select
             Case "timestamp"
                 ty = GetType(Int64)
-                Exit Select
             Case "tinyint"
                 ty = GetType(Byte)
-                Exit Select
             Case "uniqueidentifier"
                 ty = GetType(Guid)
-                Exit Select
             Case "varbinary"
                 ty = GetType(Byte())
-                Exit Select
             Case "varchar"
                 ty = GetType(String)
-                Exit Select
             Case "bit"
                 ty = GetType(Boolean)
-                Exit Select
             Case "binary"
                 ty = GetType(Byte())
-                Exit Select
         End Select
         Return ty
     End Function
@@ -1478,76 +1450,52 @@ Public Class DataTableManage
         Select Case DATA_TYPE
             Case "char"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
-                Exit Select
             Case "datetime", "date", "datetime2", "datetimeoffset", "time", "xml"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "decimal"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & NUMERIC_PRECISION & "," & NUMERIC_SCALE & ")"
-                Exit Select
             Case "float"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "image"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "int", "bigint"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "money"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "nchar"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
-                Exit Select
             Case "ntext"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "numeric"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & NUMERIC_PRECISION & "," & NUMERIC_SCALE & ")"
-                Exit Select
             Case "nvarchar"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
-                Exit Select
             Case "real"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "smalldatetime"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "smallint"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "smallmoney"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "sql_variant"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "text"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "timestamp"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "tinyint"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "uniqueidentifier"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "varbinary"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case "varchar"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
-                Exit Select
             Case "binary"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE & "(" & CHARACTER_MAXIMUM_LENGTH & ")"
-                Exit Select
             Case "bit"
                 temp = "@" & COLUMN_NAME & " as " & DATA_TYPE
-                Exit Select
             Case Else
                 temp = ""
         End Select

@@ -79,7 +79,6 @@ Public Class frmMain
                     ls.Add(ex.Message)
                 End Try
                 e.Result = ls
-                Exit Select
             Case 2 ' save connect string
                 Dim msg As String = ""
                 BackgroundWorker1.ReportProgress(-4)
@@ -94,7 +93,6 @@ Public Class frmMain
                 End Try
                 ls.Add(msg)
                 e.Result = ls
-                Exit Select
             Case 3 ' check connect
                 Dim msg As String = ""
                 BackgroundWorker1.ReportProgress(-2)
@@ -107,7 +105,6 @@ Public Class frmMain
                 End Try
                 ls.Add(msg)
                 e.Result = ls
-                Exit Select
             Case 4
                 BackgroundWorker1.ReportProgress(-5)
                 Try
@@ -150,7 +147,6 @@ Public Class frmMain
                     ls.Add("")
                 End Try
                 e.Result = ls
-                Exit Select
             Case 5
                 Dim strstr As String = ""
                 ' String.Replace is case-sensitive, so each spelling of the separator needs its
@@ -167,7 +163,6 @@ Public Class frmMain
                 strstr = SqlDataProvider.ExecuteNoneScript(sql, True)
                 ls.Add(strstr)
                 e.Result = ls
-                Exit Select
         End Select
     End Sub
 
@@ -218,7 +213,6 @@ Public Class frmMain
                             txtResult.Text = ""
                             btnExcute.Enabled = False
                         End If
-                        Exit Select
 
                     Case 2 ' save
                         If ls(1).ToString <> "" Then
@@ -226,14 +220,12 @@ Public Class frmMain
                         Else
                             staStatus.Text = "Save connect string  successfull."
                         End If
-                        Exit Select
                     Case 3 ' check connect
                         If ls(1).ToString <> "" Then
                             staStatus.Text = ls(1).ToString
                         Else
                             staStatus.Text = "Check connect to database successfull."
                         End If
-                        Exit Select
                     Case 4 '  auto generating
                         TsqlResult = ls
                         btnExcute.Enabled = True
@@ -289,7 +281,6 @@ Public Class frmMain
                             staStatus.Text = ls(6).ToString
                             txtResult.Text = ""
                         End If
-                        Exit Select
                     Case 5 ' Run TSQL
                         If ls(1).ToString <> "" Then
                             staStatus.Text = "Excute Fail."
@@ -300,7 +291,6 @@ Public Class frmMain
                         btnRun.Enabled = True
                         btnSaveTSQL.Enabled = True
                         btnSavetoFile.Enabled = True
-                        Exit Select
                 End Select
             Catch ex As Exception
 
